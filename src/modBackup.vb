@@ -58,7 +58,7 @@ Module modBackup
         ' taken from the trigger) and m = 0 (today, gated by the start hour). A single-task run
         ' makes only the m = 0 pass.
         SqlFrom = -1
-        Sql = "SELECT Bk_id,Bk_Desc,Bk_Database,Bk_Backup_Method,Bk_DB_Password,Bk_Backup_Path,Bk_ConterOK,Bk_ConterError,Bk_Tag,Bk_Backup_Trigger,Bk_Backup_Trigger_Day,Bk_LastRun,BK_Type,Bk_Zip_Password,Bk_Table,BK_Mezan_Factor,Bk_Start_Time FROM Tasks WHERE Bk_Active=1 ORDER BY Bk_id"
+        Sql = "SELECT Bk_id,Bk_Desc,Bk_Database,Bk_Backup_Method,Bk_DB_Password,Bk_Backup_Path,Bk_ConterOK,Bk_ConterError,Bk_Tag,Bk_Backup_Trigger,Bk_Backup_Trigger_Day,Bk_LastRun,BK_Type,Bk_Zip_Password,Bk_Table,BK_Mezan_Factor,Bk_Start_Time,Bk_TSQL_Before,Bk_UseMDB FROM Tasks WHERE Bk_Active=1 ORDER BY Bk_id"
         If InTask Then
             SqlFrom = 0
             Sql = String.Format("SELECT * FROM Tasks WHERE Bk_id={0}", T_Id)
@@ -294,7 +294,7 @@ Module modBackup
     Public Function Backup_General_File(ByVal genFileName As String, ByVal dPath As String, ByVal Backup_File_Name As String, _
             Optional ByVal ZipPassword As String = "") As String
 
-        ' On Error Resume Next
+        On Error Resume Next
         Dim Backup_result As String = ""
 
         MkDir(FixPath(dPath))

@@ -47,7 +47,7 @@ Module modBasicFunction
     ''' uses the new values at once.
     ''' </summary>
     Public Sub Save_Setting(ByVal WPath As String, ByVal Comp_Method As Integer, ByVal DPass As String)
-        ' On Error Resume Next
+        On Error Resume Next
         If WPath.Trim <> "" Then
             Work_Path = FixPath(WPath.Trim)
 

@@ -1,0 +1,55 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' A settings folder of the test's own, and a user's answers to the program's dialogs.
+''' </summary>
+Friend Module TestEnv
+    ''' <summary>Starts the settings database in a new folder as the program's start does (init, Fix_Setting_DB).</summary>
+    Function NewSettings() As String
+        Dim root As String = Path.Combine(Path.GetTempPath(), "welnolin-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(root)
+        Environment.SetEnvironmentVariable("public", root)
+        mdb_SettingCnn.Close()
+        init()
+        Fix_Setting_DB()
+        App_Compress_Method = 0
+        Return root
+    End Function
+
+    Function Query(ByVal sql As String) As DataTable
+        Return FillTable(sql, mdb_SettingCnn)
+    End Function
+
+    ''' <summary>
+    ''' Answers the dialogs that the program opens next, one step each, in order, as a user would
+    ''' (a message box is closed by its step).
+    ''' </summary>
+    Sub Answer(ByVal ParamArray steps() As Action(Of Form))
+        Dim queue As New Queue(Of Action(Of Form))(steps)
+        Dim t As New Timer With {.Interval = 150}
+        Dim seen As Form = Nothing
+        AddHandler t.Tick, Sub()
+                               Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
+                               If top Is Nothing OrElse top Is seen Then Exit Sub
+                               seen = top
+                               If queue.Count > 0 Then queue.Dequeue()(top)
+                               If queue.Count = 0 Then t.Stop()
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>A password dialog's answer: OK with the password and its confirmation, or Cancel for Nothing.</summary>
+    Function Password(ByVal pw As String, Optional ByVal confirm As String = "") As Action(Of Form)
+        Return Sub(f)
+                   Dim p As frmPassword = f
+                   If pw Is Nothing Then p.butCancel.PerformClick() : Exit Sub
+                   p.txtPassword.Text = pw
+                   p.txtConfirmPassword.Text = confirm
+                   p.butOK.PerformClick()
+               End Sub
+    End Function
+
+    Function CloseIt() As Action(Of Form)
+        Return Sub(f) f.Close()
+    End Function
+End Module
