@@ -32,7 +32,11 @@ Friend Module TestEnv
                                Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
                                If top Is Nothing OrElse top Is seen Then Exit Sub
                                seen = top
-                               If queue.Count > 0 Then queue.Dequeue()(top)
+                               ' A step may open the next dialog, so it runs after this tick.
+                               If queue.Count > 0 Then
+                                   Dim [step] As Action(Of Form) = queue.Dequeue()
+                                   top.BeginInvoke(Sub() [step](top))
+                               End If
                                If queue.Count = 0 Then t.Stop()
                            End Sub
         t.Start()
@@ -51,5 +55,27 @@ Friend Module TestEnv
 
     Function CloseIt() As Action(Of Form)
         Return Sub(f) f.Close()
+    End Function
+End Module
+
+Friend Module MainWindow
+    ''' <summary>
+    ''' Shows the main window in setup mode as the program starts it, answering the login prompt.
+    ''' The SQL Server field points at a closed local port, so the start's connection test fails at once.
+    ''' </summary>
+    Function StartMain(Optional ByVal pw As String = "abc") As frmMain
+        SetSysValue("App_password", Encrypt(pw))
+        If GetSysValue("SQL_Server") = "" Then SetSysValue("SQL_Server", "127.0.0.1,1")
+        Answer(Password(pw))
+        Dim f As frmMain = My.Forms.frmMain
+        f.Show()
+        Return f
+    End Function
+
+    ''' <summary>A file to back up and the folder for its archives.</summary>
+    Function NewFile(ByVal root As String, ByRef backupPath As String) As String
+        backupPath = root & "\bk"
+        File.WriteAllText(root & "/data.txt", "the data")
+        Return root & "\data.txt"
     End Function
 End Module
