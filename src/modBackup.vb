@@ -224,7 +224,7 @@ Module modBackup
            Optional ByVal ZipPassword As String = "", Optional ByVal DBPassword As String = "") As String
 
 
-        ' On Error Resume Next
+        On Error Resume Next
         Dim Backup_result As String = ""
         MkDir(FixPath(dPath))
 
@@ -257,7 +257,8 @@ Module modBackup
         Err.Clear()
         Dim Sql_Error As String = ""
         Dim Bkup_Time As Long = 0
-        ExecuteNonQuery(cmd, SQL_Server_Cnn, 360, Bkup_Time)
+        Dim Backup_Cmd As New SqlClient.SqlCommand(cmd, SQL_Server_Cnn) With {.CommandTimeout = 360}
+        Bkup_Time = Backup_Cmd.ExecuteNonQuery()
 
         If Err.Number = 0 Then
             ' Compression runs only after the backup succeeded. The .bak is deleted only if
@@ -346,7 +347,7 @@ Module modBackup
     Public Function BackupTable(ByVal Database As String, ByVal Table As String, ByVal W_Path As String, ByVal net_Backup_File_Name As String, _
                     Optional ByVal Where As String = "") As String
 
-        ' On Error Resume Next
+        On Error Resume Next
         BackupTable = ""
 
         ' Writes a text export. It has header lines (Version, info = database,table,row count,
