@@ -275,6 +275,8 @@ Module modBackup
             End If
         Else
             Sql_Error = "SQL Error " & Err.Description
+            ' The archive's name tags the error, as after a failed compression.
+            Compress_Result = Backup_File
         End If
 
         If Sql_Error = "" Then

@@ -53,6 +53,13 @@ Friend Module TestEnv
                End Sub
     End Function
 
+    ''' <summary>The entries written to the event log so far (MONO_EVENTLOG_TYPE=local:folder).</summary>
+    Function EventLogFiles() As String()
+        Dim folder As String = Environment.GetEnvironmentVariable("MONO_EVENTLOG_TYPE").Substring(6)
+        If Not Directory.Exists(folder) Then Return {}
+        Return Directory.GetFiles(folder, "*", SearchOption.AllDirectories)
+    End Function
+
     Function CloseIt() As Action(Of Form)
         Return Sub(f) f.Close()
     End Function
