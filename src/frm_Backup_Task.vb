@@ -257,7 +257,7 @@ Public Class frm_Backup_Task
         OpenFileDialog1.Title = "Please select a file"
         OpenFileDialog1.Filter = "All Files|*.*"
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-            txtFilePath.Text = OpenFileDialog1.FileName
+            txtFilePath.Text = OpenFileDialog1.FileName.Replace("/", "\")
         End If
     End Sub
 

@@ -96,4 +96,75 @@ Public Class SettingsJobTests
         f.butRemove.PerformClick()
         Assert.Equal(0, Query("SELECT * FROM Tasks").Rows.Count)
     End Sub
+
+    <Fact>
+    Public Sub RunFileTask_ArchivesIntoAnExistingFolderAndCountsIt()
+        Dim root As String = NewSettings()
+        Dim bk As String = ""
+        Dim src As String = NewFile(root, bk)
+        MkDir(bk)
+        Task_Type = 2
+        Save_Task(0, src, "", "File", bk, "", Encrypt("fz"), 0, 1, 0, 1, 0, 0, "", 0)
+        App_Compress_Method = 2
+
+        StartCopy(1)
+
+        Dim archive As String = Directory.GetFiles(root & "/bk").Single()
+        Assert.Equal("data.txt~Backup-" & Format(Today, "yyyy-MM-dd") & ".zip", Path.GetFileName(archive))
+        Using zip As Ionic.Zip.ZipFile = Ionic.Zip.ZipFile.Read(archive)
+            Dim content As New MemoryStream
+            zip("data.txt").ExtractWithPassword(content, "fz")
+            Assert.Equal("the data", System.Text.Encoding.UTF8.GetString(content.ToArray()))
+        End Using
+        Assert.Equal(1, CInt(Query("SELECT Bk_ConterOK FROM Tasks").Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub Settings_SavesWorkPathCompressionAndDefaultPasswordWhenTheFolderExists()
+        Dim root As String = NewSettings()
+        Work_Path = FixPath(MDB_Path)
+        MkDir(root & "\work")
+        Answer(Sub(d)
+                   Dim s As frmSetting = d
+                   s.txtWorkPath.Text = root & "\work"
+                   s.cmbCompress.SelectedIndex = 2
+                   s.txtDefPassword.Text = "dp1"
+                   s.butSave.PerformClick()
+               End Sub)
+        Call New frmMain().SettingToolStripMenuItem.PerformClick()
+        Assert.Equal(root & "\work\", GetSysValue("Work_Path"))
+        Assert.Equal("2", GetSysValue("APP_Compress_Method"))
+        Assert.Equal("dp1", GetSysValue("DefPassword"))
+        Assert.Equal(2, App_Compress_Method)
+    End Sub
+
+    <Fact>
+    Public Sub ServiceMode_RunsADueFileTaskAndKeepsOnlyTheLastArchives()
+        Dim root As String = NewSettings()
+        Dim bk As String = ""
+        Dim src As String = NewFile(root, bk)
+        MkDir(bk)
+        Task_Type = 2
+        Save_Task(0, src, "", "File", bk, "", "", 4, 1, 0, 1, 0, 0, "", 0)
+        Dim name = Function(d As Integer) "data.txt~Backup-" & Format(Today.AddDays(d), "yyyy-MM-dd") & ".txt.gz"
+        For Each d As Integer In {-20, -9, -3}
+            File.WriteAllText(root & "/bk/" & name(d), "old")
+        Next
+        App_Compress_Method = 1
+
+        StartCopy(0)
+
+        Dim names As List(Of String) = Directory.GetFiles(root & "/bk").Select(Function(n) Path.GetFileName(n)).OrderBy(Function(n) n).ToList()
+        Assert.Equal({name(-3), name(-1), name(0)}, names)
+    End Sub
+
+    <Fact>
+    Public Sub Closing_WithoutAnActiveSqlTask_ClosesWithoutAsking()
+        Dim root As String = NewSettings()
+        Task_Type = 1
+        Save_Task(0, "Shop_20", "", "Inactive", root & "\bk", "", "", 0, 0, 0, 1, 0, 0, "", 0)
+        Dim f As frmMain = StartMain()
+        f.Close()
+        Assert.True(f.IsDisposed)
+    End Sub
 End Class
