@@ -88,11 +88,13 @@ Public Class frmMain
                 R = ChekLogin()
                 If R = 1 Then Exit For
                 If R = -1 Then
+                    flgForceExit = True
                     Me.Close()
                     Exit Sub
                 End If
             Next
             If R = 0 Then
+                flgForceExit = True
                 Me.Close()
                 Exit Sub
             End If

@@ -159,6 +159,26 @@ Public Class SettingsJobTests
     End Sub
 
     <Fact>
+    Public Sub Login_FiveWrongPasswordsCloseWithoutTheExitQuestionOfActiveSqlTasks()
+        Dim root As String = NewSettings()
+        Task_Type = 1
+        Save_Task(0, "Shop_20", "", "Active", root & "\bk", "", "", 0, 1, 0, 1, 0, 0, "", 0)
+        SetSysValue("App_password", Encrypt("abc"))
+        SetSysValue("SQL_Server", "127.0.0.1,1")
+        Dim asked As Boolean = False
+        Dim pending As Timer = Answer(Password("bad"), Password("bad"), Password("bad"), Password("bad"), Password("bad"),
+                                      Sub(m)
+                                          asked = True
+                                          m.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "No").PerformClick()
+                                      End Sub)
+        Dim f As frmMain = My.Forms.frmMain
+        f.Show()
+        pending.Stop()
+        Assert.False(asked)
+        Assert.True(f.IsDisposed)
+    End Sub
+
+    <Fact>
     Public Sub Closing_WithoutAnActiveSqlTask_ClosesWithoutAsking()
         Dim root As String = NewSettings()
         Task_Type = 1

@@ -22,9 +22,9 @@ Friend Module TestEnv
 
     ''' <summary>
     ''' Answers the dialogs that the program opens next, one step each, in order, as a user would
-    ''' (a message box is closed by its step).
+    ''' (a message box is closed by its step). The timer it returns stops a step that no dialog came for.
     ''' </summary>
-    Sub Answer(ByVal ParamArray steps() As Action(Of Form))
+    Function Answer(ByVal ParamArray steps() As Action(Of Form)) As Timer
         Dim queue As New Queue(Of Action(Of Form))(steps)
         Dim t As New Timer With {.Interval = 150}
         Dim seen As Form = Nothing
@@ -40,7 +40,8 @@ Friend Module TestEnv
                                If queue.Count = 0 Then t.Stop()
                            End Sub
         t.Start()
-    End Sub
+        Return t
+    End Function
 
     ''' <summary>A password dialog's answer: OK with the password and its confirmation, or Cancel for Nothing.</summary>
     Function Password(ByVal pw As String, Optional ByVal confirm As String = "") As Action(Of Form)
