@@ -32,6 +32,7 @@ Public Class frmMain
             If dt.Rows(0)(0) > 0 Then
                 Dim msg As String = ""
                 If TestConn(msg) = True Then
+                    flgForceExit = True
                     Application.Exit()
                 Else
                     If MsgBox(msg & vbCrLf & vbCrLf & "Do you want to exit forced?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2) = MsgBoxResult.No Then

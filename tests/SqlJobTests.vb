@@ -194,6 +194,15 @@ Public Class SqlJobTests
     End Sub
 
     <Fact>
+    Public Sub Closing_WithAnActiveSqlTaskAndTheServerUp_Closes()
+        Task_Type = 1
+        Save_Task(0, "Shop_20", "", "Shop", Root & "\bk", "", "", 0, 1, 0, 1, 0, 0, "", 0)
+        Dim f As frmMain = StartMain()
+        f.butClose.PerformClick()
+        Assert.True(f.IsDisposed)
+    End Sub
+
+    <Fact>
     Public Sub Closing_WithAnActiveSqlTaskAndTheServerDown_AsksBeforeExit()
         Task_Type = 1
         Save_Task(0, "Shop_20", "", "Shop", Root & "\bk", "", "", 0, 1, 0, 1, 0, 0, "", 0)
