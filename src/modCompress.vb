@@ -17,6 +17,8 @@ Module modCompress
             strResult = destFile & ".7z"
             Seven_Zip(sourceFile, strResult, Password)
             If Dir(strResult) = "" Or modFileFunctions.GetFileSize(strResult) = 0 Then
+                ' The Zip archive stands in for the failed 7-Zip one, so that failure is no error.
+                Err.Clear()
                 strResult = destFile & ".zip"
                 Zip_CompressFile(sourceFile, strResult, Password)
             End If
@@ -113,12 +115,10 @@ Module modCompress
             CompressTo.DefaultItemName = s
 
             CompressTo.CompressStream(inFile, outFile, Password)
-        Catch ex As Exception
-
+        Finally
+            inFile.Close()
+            outFile.Close()
         End Try
-
-        inFile.Close()
-        outFile.Close()
     End Sub
 
 

@@ -38,4 +38,21 @@ Public Class CompressTests
         End If
         Assert.Equal(File.ReadAllText(source), File.ReadAllText(back & "data.txt"))
     End Sub
+
+    <Fact>
+    Public Sub BackupFile_A7zFailureIsAnErrorUnlessAutoFallsBackToZip()
+        Dim dir As String = NewSettings() & "\"
+        File.WriteAllText(dir & "data.txt", "the data")
+        Dim path As String = Environment.GetEnvironmentVariable("PATH")
+        ' the 7z program is not found, as when the 7-Zip library is missing
+        Environment.SetEnvironmentVariable("PATH", "")
+        Try
+            App_Compress_Method = 3
+            Assert.StartsWith("ERR|" & dir & "out\data.7z|Zip Error", Backup_General_File(dir & "data.txt", dir & "out", "data"))
+            App_Compress_Method = 0
+            Assert.Equal("OK_|" & dir & "out\data.zip", Backup_General_File(dir & "data.txt", dir & "out", "data"))
+        Finally
+            Environment.SetEnvironmentVariable("PATH", path)
+        End Try
+    End Sub
 End Class
