@@ -117,14 +117,15 @@ Module modMDBvb
         MDB_Conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source= " & MDB
         Err.Clear()
 
-        If WithDelete = True Then
-            ExecuteNonQuery("Delete from " & Tbl_Name, SQL_Server_Cnn, 30, 0)
-        End If
         Dim SQL As String = "SELECT * FROM " & Tbl
         Dim tmp As DataTable
         Err.Clear()
         tmp = FillTable(SQL, MDB_Conn)
-
+        ' The table is emptied only after the MDB's rows were read; else it stays as it was.
+        If Err.Number <> 0 Then Exit Sub
+        If WithDelete = True Then
+            ExecuteNonQuery("Delete from " & Tbl_Name, SQL_Server_Cnn, 30, 0)
+        End If
 
         For R As Integer = 0 To tmp.Rows.Count - 1
             Dim Cmd As New SqlClient.SqlCommand

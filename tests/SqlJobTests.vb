@@ -232,5 +232,10 @@ Public Class SqlJobTests
         Dim restored As DataTable = FillTable("SELECT SG_Id, SG_AcNum FROM MT004_SG.dbo.DORDANOR_Signature2 ORDER BY SG_Id", SQL_Server_Cnn)
         Assert.Equal({"1000-01", "1000-02", "1000-03"}, restored.Rows.Cast(Of DataRow).Select(Function(r) r("SG_AcNum").ToString()))
         Assert.Equal(New Byte() {&H89, &H50, &H4E, &H47, &HD, &HA, &H1A, &HA, 2}, File.ReadAllBytes("D:/gh/1000-02tmp.jpg"))
+
+        ' without an MDB to read, the restore leaves the table as it was
+        File.Delete("D:/t.mdb")
+        f.Button2.PerformClick()
+        Assert.Equal(3, FillTable("SELECT SG_Id FROM MT004_SG.dbo.DORDANOR_Signature2", SQL_Server_Cnn).Rows.Count)
     End Sub
 End Class
