@@ -22,12 +22,13 @@ Module modWinsockFunctions
         sender.GetData(tmp)
         sender.Data = sender.Data & tmp
         Dim i As Integer = InStr(sender.Data, EOM)
-        If i > 0 Then
+        Do While i > 0
             tmp = sender.Data.Substring(0, i - 1)
             sender.Data = sender.Data.Substring(i + 4)
             Dim Tmp1 As String = tmp
             ReciveData(sender, Tmp1)
-        End If
+            i = InStr(sender.Data, EOM)
+        Loop
     End Sub
     Public Sub ReciveData(sender As Winsock, SendLine As String)
 

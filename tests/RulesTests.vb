@@ -1,4 +1,4 @@
-''' <summary>The rules that the runs rest on: the schedule, the filter placeholders, the stored passwords.</summary>
+''' <summary>The rules that the runs rest on: the schedule, the filter placeholders, the stored passwords, the socket messages.</summary>
 Public Class RulesTests
     Private Shared Function Due(ByVal dy As Integer, ByVal trigger As Integer, ByVal day As Integer, ByVal startHour As Integer, ByRef file As String, Optional ByRef delete As String = "", Optional ByVal keep As Integer = 0, Optional ByVal force As Boolean = False) As Boolean
         init()
@@ -57,6 +57,25 @@ Public Class RulesTests
         Assert.Contains("b<= CONVERT(DATETIME, '" & y & "-12-31 00:00:00', 102)", w)
         Assert.Contains("c>= CONVERT(DATETIME, '" & (y - 1) & "-01-01 00:00:00', 102)", w)
         Assert.Contains("d< CONVERT(DATETIME, '" & Format(Today, "yyyy-MM-dd"), w)
+    End Sub
+
+    <Fact>
+    Public Sub DataArrival_HandsOnEveryWholeMessageOfOneReceive()
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        Using client As New Net.Sockets.TcpClient("127.0.0.1", CType(listener.LocalEndpoint, Net.IPEndPoint).Port)
+            ConnectionRequest(lisSock, listener.AcceptSocket())
+            listener.Stop()
+            Dim sock As Winsock = nWinsock(nWinsock.Count - 1)
+            Dim sent() As Byte = Text.Encoding.UTF8.GetBytes("one" & EOM & "two" & EOM & "thr")
+            client.GetStream().Write(sent, 0, sent.Length)
+            Dim waited As Integer = 0
+            Do Until sock.Data.EndsWith("thr") Or waited > 5000
+                Threading.Thread.Sleep(50) : waited += 50
+            Loop
+            Threading.Thread.Sleep(200)
+            Assert.Equal("thr", sock.Data)
+        End Using
     End Sub
 
     <Fact>
