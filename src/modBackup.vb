@@ -388,7 +388,7 @@ Module modBackup
 
             FieldsString = FieldsString & "Delete = all"
 
-            Dim Txt(tRows) As String
+            Dim Txt(tRows - 1) As String
 
 
             For t As Integer = 0 To tRows - 1
