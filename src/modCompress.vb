@@ -91,13 +91,13 @@ Module modCompress
 
     Public Sub Seven_UnZip(ByVal ZipFile As String, ByVal ExtractTo As String, Optional ByVal password As String = "")
         SevenZipBase.SetLibraryPath(SevenZipDLL)
+        Dim fs As New FileStream(ZipFile, FileMode.Open)
         Try
-            Dim fs As New FileStream(ZipFile, FileMode.Open)
             Dim RunFolder As String = fs.Name.Substring(0, fs.Name.LastIndexOf("\"))
             Dim e As SevenZipExtractor = New SevenZipExtractor(fs, password)
             e.ExtractArchive(ExtractTo)
+        Finally
             fs.Close()
-        Catch ex As Exception
         End Try
     End Sub
 
