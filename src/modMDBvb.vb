@@ -170,7 +170,7 @@ Module modMDBvb
         Where = Replace(Where, "%StartYear%", sy, , , CompareMethod.Text)
         Where = Replace(Where, "%EndYear%", ey, , , CompareMethod.Text)
         Where = Replace(Where, "%StartPrevYear%", spy, , , CompareMethod.Text)
-        Where = Replace(Where, "Where", "", , , CompareMethod.Text)
+        Where = System.Text.RegularExpressions.Regex.Replace(Where, "^\s*Where\b", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         Return Where.Trim
     End Function
 End Module
