@@ -191,6 +191,7 @@ Public Class frmMain
         ' DialogResult.Ignore is the only result treated as "saved". Callers refresh the grid only
         ' then.
         Dim R As Boolean = (frm.DialogResult = Windows.Forms.DialogResult.Ignore)
+        frm.Dispose()
         Return R
 
     End Function

@@ -171,6 +171,7 @@ new_loop:
         frmL.Dispose()
         GoTo new_loop
 is_ok:
+        frmL.Dispose()
         frmMain.Enabled = True
 
         Return p
