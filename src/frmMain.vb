@@ -386,7 +386,6 @@ Public Class frmMain
         Me.Enabled = True
     End Function
     Public Function Chek_App_Password() As Boolean
-        Static one As Object = 0
         Chek_App_Password = False
         ' When no password is stored the user must set one. Cancelling (Chr(8)) disposes the form
         ' and ends the whole process.
@@ -477,7 +476,6 @@ Public Class frmMain
         Dim BKmtd As Object = dt.Rows(0).Item("Bk_Backup_Method")
         Dim BKPath As Object = dt.Rows(0).Item("Bk_Backup_Path")
         Dim BKLastRun As Object = dt.Rows(0).Item("Bk_LastRun")
-        Dim BKAct As Object = dt.Rows(0).Item("Bk_Active")
         Dim bktb As Object = dt.Rows(0).Item("Bk_Table")
         Dim bk_Mezan_Factor As Object = dt.Rows(0).Item("BK_Mezan_Factor")
         Dim Bk_Start_Time As Object = dt.Rows(0).Item("Bk_Start_Time")
@@ -592,17 +590,13 @@ Public Class frmMain
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
-        Dim t1 As Long = Now.Ticks
         Create_MDB("MT004_SG", "DORDANOR_Signature", "D:\", "", "")
-        Dim t2 As Long = Now.Ticks
     End Sub
 
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         On Error Resume Next
-        Dim t1 As Long = Now.Ticks
         Restore_MDB_Table("d:\t.mdb", "MT004_SG", "DORDANOR_Signature", True)
-        Dim t2 As Long = Now.Ticks
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
@@ -613,24 +607,12 @@ Public Class frmMain
         Dim fp As Object = FixPath("D:\gh")
         MkDir(fp)
         c1.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source= " & dbfile
-        Dim cmd As New OleDbCommand
-        cmd.Connection = c1
         Dim Sql As String = "SELECT * FROM DORDANOR_Signature"
         Dim dt As DataTable = FillTable(Sql, c1)
         For i As Int32 = 0 To dt.Rows.Count - 1
-            Dim sg_id As Object = dt.Rows(i)("SG_Id")
-            Dim sg_acc_id As Object = dt.Rows(i)("SG_AccId")
             Dim sg_Acc_no As String = dt.Rows(i)("SG_AcNum").ToString.Trim
-            Dim sg_agnet_id As Object = dt.Rows(i)("SG_AgentId")
-            Dim sg_active As Object = dt.Rows(i)("SG_Active")
-            Dim sg_userid As Object = dt.Rows(i)("SG_UserId")
-            Dim sg_date As String = Format(dt.Rows(i)("SG_Date"), "yyyy/MM/dd")
-            Dim Sg_Style As String = dt.Rows(i)("SG_Style").ToString.Trim
 
-            Dim Ssg_Ccy As Object = dt.Rows(i)("SG_CCY")
-            Dim Sg_Sg1 As Object = dt.Rows(i)("SG_Image1")
-
-            Dim sg_file_last As Object = fp & "tmp.jpg"
+            Dim sg_file_last As Object
             sg_file_last = fp & sg_Acc_no & "tmp.jpg"
 
             Kill(sg_file_last)

@@ -19,7 +19,6 @@ Module modBackup
         Dim l_id As Long
         Dim Bk_Type As Long
 
-        Dim Bk_Desc As String
         Dim Bk_DB As String
         Dim Bk_Path As String
         Dim Bk_SQL_Password As String
@@ -36,7 +35,6 @@ Module modBackup
         Dim Start_Time As Integer
         Dim Trigger As Integer
         Dim Trigger_Day As Integer
-        Dim LastRun As Date
         Dim Bk_UseMDB As Object
 
         Dim netBackupFile As String
@@ -73,7 +71,6 @@ Module modBackup
 
                 Bk_Type = tbl.Rows(t)("BK_Type")
 
-                Bk_Desc = tbl.Rows(t)("Bk_Desc").ToString.Trim
                 Bk_DB = tbl.Rows(t)("Bk_Database").ToString.Trim
                 Bk_Path = tbl.Rows(t)("Bk_Backup_Path").ToString.Trim
                 Bk_SQL_Password = ""
@@ -113,10 +110,6 @@ Module modBackup
                 ' A trigger of 0 is treated as 1 (each day), so NeedBackup takes its daily branch.
                 If Trigger = 0 Then Trigger = 1
                 Trigger_Day = tbl.Rows(t)("Bk_Backup_Trigger_Day")
-
-                ' A null or unparsable last-run value falls back to 2000/01/01.
-                LastRun = "2000/01/01"
-                If Not IsDBNull(tbl.Rows(t)("Bk_LastRun")) Then If IsDate(tbl.Rows(t)("Bk_LastRun")) Then LastRun = tbl.Rows(t)("Bk_LastRun")
 
                 Bk_TSQL_Before = tbl.Rows(t)("Bk_TSQL_Before").ToString.Trim
                 Bk_UseMDB = tbl.Rows(t)("Bk_UseMDB")
@@ -252,13 +245,11 @@ Module modBackup
         SQL_Server_Cnn.Close()
         SQL_Server_Cnn.ConnectionString = Get_SQL_Server_Connection(15)
         SQL_Server_Cnn.Open()
-        Dim k As Integer = SQL_Server_Cnn.ConnectionTimeout
 
         Err.Clear()
         Dim Sql_Error As String = ""
-        Dim Bkup_Time As Long = 0
         Dim Backup_Cmd As New SqlClient.SqlCommand(cmd, SQL_Server_Cnn) With {.CommandTimeout = 360}
-        Bkup_Time = Backup_Cmd.ExecuteNonQuery()
+        Backup_Cmd.ExecuteNonQuery()
 
         If Err.Number = 0 Then
             ' Compression runs only after the backup succeeded. The .bak is deleted only if
@@ -355,7 +346,6 @@ Module modBackup
         ' Writes a text export. It has header lines (Version, info = database,table,row count,
         ' fields = name As .NET type, Delete = all), then one line per row.
         Dim Backup_File As String = FixPath(W_Path) & (net_Backup_File_Name) & ".tbl"
-        Dim ext As String = Get_Bakcup_Ext(Backup_File)
         ' Clears a leftover export from an earlier run.
         Kill(Backup_File)
         Application.DoEvents()
@@ -419,7 +409,7 @@ Module modBackup
                             cellText = cellText.Replace("„", "ƒ‡ƒ")
                             ' Every non-null value is single-quoted with quotes doubled, including
                             ' booleans written as '1'/'0'. NULL is written unquoted.
-                            cellText = "'" & cellText.ToString.Trim & "'"
+                            cellText = "'" & cellText.Trim & "'"
                         End If
 
 
@@ -484,8 +474,6 @@ Module modBackup
         DeleteFile = ""
 
         If Bk_Tye = 1 Then
-            Database.ToLower.Trim()
-
             Date_str = Get_Bakcup_File_Name(Database, Backup_Path, CurrentDate)
 
         ElseIf Bk_Tye = 2 Then
@@ -505,8 +493,6 @@ Module modBackup
         If Dy = -1 Then
 
             If Trigger = 1 Then ' Each Day
-                CurrentDate = CurrentDate.AddDays(-1)
-
                 CurrentDate = Now.AddDays(-1)
 
                 ' Weekday counts Sunday as 1, so 6 is Friday and 7 is Saturday.
@@ -542,7 +528,6 @@ Module modBackup
                     End If
                 Next t
                 CurrentDate = Now.AddDays(Md)
-                CurrentDate = CurrentDate
             End If
             If CurrentDate > Now AndAlso Not Force Then Date_str = ""
 

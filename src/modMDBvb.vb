@@ -8,7 +8,6 @@ Module modMDBvb
         On Error Resume Next
         Dim MDB_FILE As String = ""
         Dim MDB As String = FixPath(W_Path) & Database & "-" & Table & ".mdb"
-        Dim flds As String = ""
         cls.Open(SQL_Server_Cnn, Database & ".dbo." & Table)
 
         Kill(MDB)
@@ -54,9 +53,7 @@ Module modMDBvb
                 typ = "DECIMAL(18,5)"
             End If
             ExecuteNonQuery(String.Format("ALTER Table {0} ADD COLUMN {1} {2}", Table, cls.GetField(I).ColumnName, typ), MDB_Conn)
-            flds &= cls.GetField(I).ColumnName & ","
         Next
-        If flds <> "" Then flds = flds.Substring(0, flds.Length - 1)
         FillMDB(Database, Table, Where)
         MDB_Conn.Close()
 

@@ -68,9 +68,6 @@ Module modMain
         If Dir(SevenZipDLL) = "" Then
             System.IO.File.WriteAllBytes(SevenZipDLL, My.Resources._7z)
         End If
-        If Dir(SevenZipDLL) = "" Then
-            System.IO.File.WriteAllBytes(SevenZipDLL, My.Resources._7z)
-        End If
         If Dir(SevenLibZipDLL) = "" Then
             System.IO.File.WriteAllBytes(SevenLibZipDLL, My.Resources.SevenZipSharp)
         End If
@@ -116,7 +113,6 @@ Module modMain
     Function GetSysValue(ByVal key As String)
         Dim Value As String = ""
         Dim SQL As String = String.Format("SELECT Sys_Value FROM SystemValue WHERE Sys_Key='{0}'", key.Trim.Replace("'", "''"))
-        Dim DS As New DataSet
         Dim reader As DataTable = FillTable(SQL, mdb_SettingCnn)
         If reader.Rows.Count > 0 Then Value = Trim(reader.Rows(0)(0))
         If Value <> "" Then Value = Decrypt(Value)
@@ -128,7 +124,6 @@ Module modMain
     ''' quotes are doubled.
     ''' </summary>
     Sub SetSysValue(ByVal key As String, ByVal Value As String)
-        Dim DS As New DataSet
         Dim SQL As String = String.Format("SELECT Sys_Value FROM SystemValue WHERE Sys_Key='{0}'", key.Trim.Replace("'", "''"))
         Dim reader As DataTable = FillTable(SQL, mdb_SettingCnn)
         If reader.Rows.Count = 0 Then

@@ -25,8 +25,7 @@ Module modWinsockFunctions
         Do While i > 0
             tmp = sender.Data.Substring(0, i - 1)
             sender.Data = sender.Data.Substring(i + 4)
-            Dim Tmp1 As String = tmp
-            ReciveData(sender, Tmp1)
+            ReciveData(sender, tmp)
             i = InStr(sender.Data, EOM)
         Loop
     End Sub
