@@ -13,7 +13,7 @@ Module modWinsockFunctions
         AddHandler WSock.DataArrival, AddressOf DataArrival
     End Sub
     Public Sub ChangeSock(sender As Winsock, state As WinsockStates)
-        If state = 0 Then
+        If state = WinsockStates.Closed Then
             nWinsock.Remove(sender)
         End If
     End Sub
