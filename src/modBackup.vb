@@ -121,7 +121,7 @@ Module modBackup
                 Dim deleteFiles As String = ""
                 ' check for backup date and time
                 Dim NeedB As Boolean = NeedBackup(m, bk_Type, Bk_DB, Bk_Table, Trigger, Trigger_Day, bk_Method, Start_Time, Bk_Path, netBackupFile, deleteFiles, InTask)
-                Dim Backup_NetFile_Name As String = Get_Bakcup_Net_File_Name(netBackupFile)
+                Dim Backup_NetFile_Name As String = Get_Backup_Net_File_Name(netBackupFile)
                 Dim deleteBackup_File_Name As String = ""
                 ' A single-task run backs up even when NeedBackup returns False, for example when
                 ' today's archive already exists.
@@ -282,7 +282,7 @@ Module modBackup
 
     ''' <summary>
     ''' Compresses genFileName into dPath under Backup_File_Name plus an extension from
-    ''' Get_Bakcup_Ext. The source file is left in place. The result uses the same format as
+    ''' Get_Backup_Ext. The source file is left in place. The result uses the same format as
     ''' Backup_SQL_Database.
     ''' </summary>
     Public Function Backup_General_File(ByVal genFileName As String, ByVal dPath As String, ByVal Backup_File_Name As String, _
@@ -293,7 +293,7 @@ Module modBackup
 
         MkDir(FixPath(dPath))
         Dim BFileName As Object = FixPath(dPath) & Backup_File_Name
-        Dim ext As String = Get_Bakcup_Ext(genFileName)
+        Dim ext As String = Get_Backup_Ext(genFileName)
 
         Err.Clear()
         Dim Compress_Result As String = CompressFile(genFileName, BFileName & ext, ZipPassword)
@@ -317,12 +317,12 @@ Module modBackup
         ' On Error Resume Next
 
         Dim Z_Temp As String = Delete_File_Name.Substring(0, Delete_File_Name.Length - 10)
-        Dim fDate As Date = Get_Bakcup_File_Date(Delete_File_Name)
+        Dim fDate As Date = Get_Backup_File_Date(Delete_File_Name)
         Dim filenames() As String = IO.Directory.GetFiles(BackupPath, Z_Temp & "*.*z*")
 
         For x As Integer = 0 To filenames.Length - 1
             Dim fPath As String = filenames(x)
-            Dim Last_Mod_date As Date = Get_Bakcup_File_Date(filenames(x))
+            Dim Last_Mod_date As Date = Get_Backup_File_Date(filenames(x))
             If Last_Mod_date < fDate Then
                 Kill(fPath)
             End If
@@ -474,13 +474,13 @@ Module modBackup
         DeleteFile = ""
 
         If Bk_Tye = 1 Then
-            Date_str = Get_Bakcup_File_Name(Database, Backup_Path, CurrentDate)
+            Date_str = Get_Backup_File_Name(Database, Backup_Path, CurrentDate)
 
         ElseIf Bk_Tye = 2 Then
-            Date_str = Get_Bakcup_File_Name(Get_Bakcup_Net_File_Name(Database), Backup_Path, CurrentDate)
+            Date_str = Get_Backup_File_Name(Get_Backup_Net_File_Name(Database), Backup_Path, CurrentDate)
 
         ElseIf Bk_Tye = 3 Then
-            Date_str = Get_Bakcup_File_Name(Get_Bakcup_Net_File_Name(Database & "-" & Table & ".tbl"), Backup_Path, CurrentDate)
+            Date_str = Get_Backup_File_Name(Get_Backup_Net_File_Name(Database & "-" & Table & ".tbl"), Backup_Path, CurrentDate)
 
         End If
 

@@ -9,7 +9,7 @@ Module modFileFunctions
         Return result
     End Function
 
-    Public Function Get_Bakcup_File_Name(ByVal database As String, ByVal dPath As String, Optional ByVal Dat As Date = Nothing) As String
+    Public Function Get_Backup_File_Name(ByVal database As String, ByVal dPath As String, Optional ByVal Dat As Date = Nothing) As String
         On Error Resume Next
         If Dat = Nothing Then Dat = Now
         Dim s As String = ""
@@ -30,22 +30,22 @@ Module modFileFunctions
         Return s
     End Function
 
-    Public Function Get_Bakcup_Net_File_Name(ByVal fileName As String) As String
+    Public Function Get_Backup_Net_File_Name(ByVal fileName As String) As String
         On Error Resume Next
         Dim fn As String = "\" & fileName.Trim
         Return fn.Substring(InStrRev(fn, "\"))
     End Function
 
-    Public Function Get_Bakcup_Path(ByVal fileName As String) As String
+    Public Function Get_Backup_Path(ByVal fileName As String) As String
         On Error Resume Next
         Dim fn As String = "\" & fileName.Trim
         Return fn.Substring(1, InStrRev(fn, "\") - 1)
     End Function
 
-    Public Function Get_Bakcup_File_Date(ByVal fileName As String) As Date
+    Public Function Get_Backup_File_Date(ByVal fileName As String) As Date
         On Error Resume Next
         Dim d As Date = CDate("2000/01/01")
-        Dim fn As String = Get_Bakcup_Net_File_Name(fileName)
+        Dim fn As String = Get_Backup_Net_File_Name(fileName)
         Dim Test As String = fn.Substring(InStr(fn, "~Backup-", vbTextCompare) + 7, 10)
 
         If IsDate(Test) Then
@@ -58,7 +58,7 @@ Module modFileFunctions
         Return CDate(Format(d, "yyyy/MM/dd"))
     End Function
 
-    Public Function Get_Bakcup_Net_File_Name_WithouExt(ByVal fileName As String) As String
+    Public Function Get_Backup_Net_File_Name_WithouExt(ByVal fileName As String) As String
         On Error Resume Next
         Dim fi As System.IO.FileInfo = New System.IO.FileInfo(fileName)
         Dim Ext As String = fi.Extension
@@ -67,7 +67,7 @@ Module modFileFunctions
         Return result.Substring(0, result.Length - (Ext.Length))
     End Function
 
-    Public Function Get_Bakcup_Ext(ByVal fileName As String) As String
+    Public Function Get_Backup_Ext(ByVal fileName As String) As String
         On Error Resume Next
         Dim fi As System.IO.FileInfo = New System.IO.FileInfo(fileName)
         Dim Ext As String = fi.Extension
