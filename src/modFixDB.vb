@@ -103,17 +103,17 @@ Module modFixDB
         ExecuteNonQuery("delete FROM Tasks WHERE Bk_Database Like '%_sg'", mdb_SettingCnn)
         ' Only the first matching type-1 task is used as the source. The pattern needs at least
         ' three characters, so the Substring below cannot get a negative length.
-        Dim reader As DataTable = FillTable("SELECT * FROM Tasks WHERE Bk_Database Like '%_20' AND BK_Type=1", mdb_SettingCnn)
-        If reader.Rows.Count > 0 Then
+        Dim dt As DataTable = FillTable("SELECT * FROM Tasks WHERE Bk_Database Like '%_20' AND BK_Type=1", mdb_SettingCnn)
+        If dt.Rows.Count > 0 Then
             ' Task_Type is module-wide and stays 3 after this call.
             Task_Type = 3
-            Dim Database_Name As String = reader.Rows(0).Item("Bk_Database").ToString.Trim
-            Dim BK_Backup_Path As String = reader.Rows(0).Item("Bk_Backup_Path").ToString.Trim
-            Dim BK_DB_Password As String = reader.Rows(0).Item("Bk_DB_Password").ToString.Trim
+            Dim Database_Name As String = dt.Rows(0).Item("Bk_Database").ToString.Trim
+            Dim BK_Backup_Path As String = dt.Rows(0).Item("Bk_Backup_Path").ToString.Trim
+            Dim BK_DB_Password As String = dt.Rows(0).Item("Bk_DB_Password").ToString.Trim
             ' For example, "ABC_20" becomes "ABC_" upper-cased plus "SG", giving "ABC_SG".
             Dim sgDatabase As String = Database_Name.Substring(0, Database_Name.Length - 2).ToUpper & "SG"
             Save_Task(0, sgDatabase, "DORDANOR_Signature", "Sign", BK_Backup_Path, BK_DB_Password, "", 5, 1, 13, 2, 4, 0, "SG_Date>=%StartPrevYear%", 1)
         End If
-        reader.Dispose()
+        dt.Dispose()
     End Sub
 End Module

@@ -76,10 +76,10 @@ Module modMain
         ' in modFixDB all run on it.
         Err.Clear() : mdb_SettingCnn.Open()
         Dim SQL As String = "SELECT Sys_Value FROM SystemValue WHERE Sys_Key='DefPassword'"
-        Dim reader As DataTable = FillTable(SQL, mdb_SettingCnn)
+        Dim dt As DataTable = FillTable(SQL, mdb_SettingCnn)
         ' The default password is seeded only when its key is missing. At that moment, type-3
         ' tasks get it as their database password and their zip password is cleared.
-        If reader.Rows.Count = 0 Then
+        If dt.Rows.Count = 0 Then
             SQL = "INSERT INTO SystemValue(Sys_Key,Sys_Value)" & "VALUES('DefPassword','#/#DEFAULT_PASSWORD_PLACEHOLDER')"
             ExecuteNonQuery(SQL, mdb_SettingCnn)
             ExecuteNonQuery("Update Tasks set Bk_DB_Password='#/#DEFAULT_PASSWORD_PLACEHOLDER',Bk_Zip_Password='' Where BK_Type=3", mdb_SettingCnn)
@@ -113,8 +113,8 @@ Module modMain
     Function GetSysValue(ByVal key As String)
         Dim Value As String = ""
         Dim SQL As String = String.Format("SELECT Sys_Value FROM SystemValue WHERE Sys_Key='{0}'", key.Trim.Replace("'", "''"))
-        Dim reader As DataTable = FillTable(SQL, mdb_SettingCnn)
-        If reader.Rows.Count > 0 Then Value = Trim(reader.Rows(0)(0))
+        Dim dt As DataTable = FillTable(SQL, mdb_SettingCnn)
+        If dt.Rows.Count > 0 Then Value = Trim(dt.Rows(0)(0))
         If Value <> "" Then Value = Decrypt(Value)
         Return Value
     End Function
@@ -125,8 +125,8 @@ Module modMain
     ''' </summary>
     Sub SetSysValue(ByVal key As String, ByVal Value As String)
         Dim SQL As String = String.Format("SELECT Sys_Value FROM SystemValue WHERE Sys_Key='{0}'", key.Trim.Replace("'", "''"))
-        Dim reader As DataTable = FillTable(SQL, mdb_SettingCnn)
-        If reader.Rows.Count = 0 Then
+        Dim dt As DataTable = FillTable(SQL, mdb_SettingCnn)
+        If dt.Rows.Count = 0 Then
             SQL = String.Format("INSERT INTO SystemValue(Sys_Key,Sys_Value)" & "VALUES('{0}','{1}')", key.Replace("'", "''"), Trim(Value).Replace("'", "''"))
         Else
             SQL = String.Format("UPDATE SystemValue SET Sys_Value = '{1}' WHERE(Sys_Key = '{0}')", key.Replace("'", "''"), Trim(Value).Replace("'", "''"))
