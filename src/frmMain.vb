@@ -522,17 +522,17 @@ Public Class frmMain
         ' not contain slashes.
         If IsDate(BKLastRun) = True Then LastRunVal = Format(BKLastRun, "yyyy/MM/dd HH:mm:ss")
 
-        Dim LFRT1 As String = ""
-        Dim LFRT2 As String = ""
+        Dim MezanLabel As String = ""
+        Dim MezanValue As String = ""
         If bk_Mezan_Factor = 1 Then
-            LFRT1 = "Mezan Factor"
-            LFRT2 = "Yes"
+            MezanLabel = "Mezan Factor"
+            MezanValue = "Yes"
         End If
 
         ' htmlProp must hold placeholders {0} to {11} in this order. Any literal braces in the
         ' Prop resource must be doubled, or String.Format fails.
         Dim HtmlText As String = _
-        String.Format(htmlProp, New Object() {BKtp, BKdesc, Q, BKdb, BKtg1, Dys, BKmtd1, Tim, BKPath, LastRunVal, LFRT1, LFRT2})
+        String.Format(htmlProp, New Object() {BKtp, BKdesc, Q, BKdb, BKtg1, Dys, BKmtd1, Tim, BKPath, LastRunVal, MezanLabel, MezanValue})
 
         WebBrowser1.DocumentText = HtmlText
 

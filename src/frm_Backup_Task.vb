@@ -287,7 +287,7 @@ Public Class frm_Backup_Task
         Next
     End Sub
 
-    Private Sub borUseDefPassword1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles botUseDefPassword1.Click
+    Private Sub botUseDefPassword1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles botUseDefPassword1.Click
         txtDBPassword.Text = Def_Password
     End Sub
 
