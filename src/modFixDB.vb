@@ -44,6 +44,8 @@ Module modFixDB
         If Fix_Id < 3 Then
             CreateMainTables()
             ExecuteNonQuery("ALTER Table Tasks ADD COLUMN BK_UseMDB Integer", mdb_SettingCnn)
+            ' The new column is NULL in the tasks that already exist; they get 0, as new tasks do.
+            ExecuteNonQuery("UPDATE Tasks SET BK_UseMDB=0 WHERE BK_UseMDB IS NULL", mdb_SettingCnn)
             SetSysValue("Fix_Id", 3)
             ' This runs after Fix_Id reaches 3, so the signature task is created by this upgrade
             ' step only.

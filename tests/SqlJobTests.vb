@@ -194,6 +194,20 @@ Public Class SqlJobTests
     End Sub
 
     <Fact>
+    Public Sub ServiceMode_RunsATableTaskOfADatabaseUpgradedFromFixId2()
+        StartMain()
+        Task_Type = 3
+        Save_Task(0, "Shop_20", "Orders", "Orders", Root & "\bk", "", "", 0, 1, 0, 1, 0, 0, "", 0)
+        ExecuteNonQuery("ALTER TABLE Tasks DROP COLUMN BK_UseMDB", mdb_SettingCnn)
+        SetSysValue("Fix_Id", 2)
+        Fix_Setting_DB()
+        App_Compress_Method = 1
+        StartCopy(0)
+        Assert.Contains("shop_20-orders.tbl~Backup-" & Format(Today, "yyyy-MM-dd") & ".tbl.gz", Directory.GetFiles(Root & "/bk").Select(Function(n) Path.GetFileName(n)))
+        Assert.Equal(1, CInt(Query("SELECT Bk_ConterOK FROM Tasks").Rows(0)(0)))
+    End Sub
+
+    <Fact>
     Public Sub Closing_WithAnActiveSqlTaskAndTheServerUp_Closes()
         Task_Type = 1
         Save_Task(0, "Shop_20", "", "Shop", Root & "\bk", "", "", 0, 1, 0, 1, 0, 0, "", 0)
