@@ -19,6 +19,18 @@ Public Class SettingsJobTests
     End Sub
 
     <Fact>
+    Public Sub FirstStart_SeedsTheDefaultPasswordSoTheNextStartKeepsATableTasksPassword()
+        NewSettings()
+        Assert.Equal(1, Query("SELECT Sys_Value FROM SystemValue WHERE Sys_Key='DefPassword'").Rows.Count)
+        Task_Type = 3
+        Save_Task(0, "Shop_20", "Orders", "Orders", "c:\bk", Encrypt("tpw"), "", 0, 1, 0, 1, 0, 0, "", 0)
+        mdb_SettingCnn.Close()
+        init()
+        Fix_Setting_DB()
+        Assert.Equal("tpw", Decrypt(Query("SELECT Bk_DB_Password FROM Tasks").Rows(0)(0)))
+    End Sub
+
+    <Fact>
     Public Sub Login_AcceptsOnlyThePasswordAndCancelEnds()
         NewSettings()
         SetSysValue("App_password", Encrypt("abc"))
